@@ -21,7 +21,7 @@ Public Module ModMain
 
             ' If the key or value is absent this is empty, and the combined paths below become
             ' relative to the current directory.
-            Dim installationLocation As String = CStr(Registry.GetValue("HKEY_LOCAL_Machine\Software\CysaVia\nxeeZee", "installpath", ""))
+            Dim installationLocation As String = CStr(Registry.GetValue("HKEY_LOCAL_MACHINE\Software\CysaVia\nxeeZee", "installpath", ""))
             Dim commonFolderLocation As String = Path.Combine(installationLocation, "Common")
             Dim mainDll As String = Path.Combine(commonFolderLocation, "Logic.VB.Main.dll")
 
@@ -45,7 +45,7 @@ Public Module ModMain
             Directory.CreateDirectory(folderName)
         End If
 
-        Dim installationLocation As String = CStr(Registry.GetValue("HKEY_LOCAL_Machine\Software\CysaVia\nxeeZee", "installpath", ""))
+        Dim installationLocation As String = CStr(Registry.GetValue("HKEY_LOCAL_MACHINE\Software\CysaVia\nxeeZee", "installpath", ""))
         Dim commonFolderLocation As String = Path.Combine(installationLocation, "Common")
 
         Try
