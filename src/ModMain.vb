@@ -77,8 +77,7 @@ Public Module ModMain
                 Process.Start(ExeCreated)
             End If
         Catch ex As Exception
-            ' Errors here end the program without a message, since the caller's handler never sees
-            ' them.
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")
             Application.Exit()
         End Try
         

@@ -1,24 +1,39 @@
 Public Class ModMainTests
 
-    <Fact>
-    Public Sub MainUnpacksAndStartsThePatchProgram()
+    ' Mono reads MONO_REGISTRY_PATH once, when the registry is first touched.
+    Private Shared Function InstallHost() As String
         Dim root = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Dim common = Path.Combine(root, "host", "Common")
         Directory.CreateDirectory(common)
         File.WriteAllText(Path.Combine(common, "Logic.VB.Main.dll"), "")
-        ' Mono reads this once, when the registry is first touched.
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(root, "registry"))
         Registry.SetValue("HKEY_LOCAL_MACHINE\Software\CysaVia\nxeeZee", "installpath", Path.Combine(root, "host"))
+        Return common
+    End Function
+
+    <Fact>
+    Public Sub MainUnpacksAndStartsThePatchProgram()
+        Dim common = InstallHost()
 
         GSTPatch.ModMain.Main()
 
         Dim log = Path.Combine(common, "GSTPatchEditLotRates.log")
-        Dim waited = Stopwatch.StartNew()
-        Do Until File.Exists(log) OrElse waited.Elapsed.TotalSeconds > 30
-            Threading.Thread.Sleep(100)
-        Loop
+        SpinWait.SpinUntil(Function() File.Exists(log), 30000)
         Assert.True(File.Exists(Path.Combine(common, "GSTPatchEditLotRates.exe")))
         Assert.Contains("GSTPatchEditLotRates started", File.ReadAllText(log))
+    End Sub
+
+    <Fact>
+    Public Sub MainShowsWhyThePatchCouldNotBeCopied()
+        ' Mono copies into the outer folder, as cp does.
+        Directory.CreateDirectory(Path.Combine(InstallHost(), "GSTPatchEditLotRates.exe", "GSTPatchEditLotRates.exe"))
+        Dim run As New Thread(AddressOf GSTPatch.ModMain.Main)
+        run.Start()
+        SpinWait.SpinUntil(Function() Application.OpenForms.Count > 0 OrElse Not run.IsAlive)
+        Dim box = Application.OpenForms(0)
+        Assert.Equal("Error", box.Text)
+        box.Invoke(New MethodInvoker(AddressOf box.Close))
+        run.Join()
     End Sub
 
 End Class
