@@ -68,6 +68,7 @@ Public Module ModMain
                         File.Copy(Path.Combine(folderName, zipEntry.FileName), Path.Combine(commonFolderLocation, "GSTPatchEditLotRates.exe"), True)
                     End If
                 Next
+                c1ZipFileInstance.Close()
             End If
 
             ' This is checked even when the zip type was not found, so an executable already in

@@ -2,33 +2,35 @@
 ' unzipping for real through System.IO.Compression.
 Public Class C1ZipFile
 
+    Private archive As ZipArchive
     Public ReadOnly Entries As New List(Of C1ZipEntry)
 
     Public Sub Open(fileName As String)
+        archive = ZipFile.OpenRead(fileName)
         Entries.Clear()
-        Using archive = ZipFile.OpenRead(fileName)
-            For Each entry In archive.Entries
-                Entries.Add(New C1ZipEntry(fileName, entry.FullName))
-            Next
-        End Using
+        For Each entry In archive.Entries
+            Entries.Add(New C1ZipEntry(entry))
+        Next
+    End Sub
+
+    Public Sub Close()
+        archive.Dispose()
     End Sub
 
 End Class
 
 Public Class C1ZipEntry
 
-    Private ReadOnly zipFileName As String
+    Private ReadOnly entry As ZipArchiveEntry
     Public ReadOnly FileName As String
 
-    Friend Sub New(zipFileName As String, fileName As String)
-        Me.zipFileName = zipFileName
-        Me.FileName = fileName
+    Friend Sub New(entry As ZipArchiveEntry)
+        Me.entry = entry
+        FileName = entry.FullName
     End Sub
 
     Public Sub Extract(destFileName As String)
-        Using archive = ZipFile.OpenRead(zipFileName)
-            archive.GetEntry(FileName).ExtractToFile(destFileName, True)
-        End Using
+        entry.ExtractToFile(destFileName, True)
     End Sub
 
 End Class
