@@ -13,7 +13,9 @@ Public Module ModMain
             Dim tempPath As String = Path.GetTempPath()
             ' The name of a fresh temp file gives a folder name unique to this run, e.g.
             ' "tmpA1B2.tmp" becomes "tmpA1B2".
-            Dim extractionFolderName = Path.GetFileNameWithoutExtension(Path.GetTempFileName())
+            Dim tempFile = Path.GetTempFileName()
+            Dim extractionFolderName = Path.GetFileNameWithoutExtension(tempFile)
+            File.Delete(tempFile)
             tempPath = Path.Combine(tempPath, extractionFolderName)
             If Not Directory.Exists(tempPath) Then
                 Directory.CreateDirectory(tempPath)
