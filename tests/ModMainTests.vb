@@ -18,9 +18,8 @@ Public Class ModMainTests
         GSTPatch.ModMain.Main()
 
         Dim log = Path.Combine(common, "GSTPatchEditLotRates.log")
-        SpinWait.SpinUntil(Function() File.Exists(log), 30000)
         Assert.True(File.Exists(Path.Combine(common, "GSTPatchEditLotRates.exe")))
-        Assert.Contains("GSTPatchEditLotRates started", File.ReadAllText(log))
+        Assert.True(SpinWait.SpinUntil(Function() File.Exists(log) AndAlso File.ReadAllText(log).Contains("GSTPatchEditLotRates started"), 30000))
     End Sub
 
     <Fact>
